@@ -54,6 +54,7 @@ Public Class frmLicenza2
             APP_UPDATE_MANIFEST = "https://www.vendor.example/software_updates/fatturecupera/update.ver"
 
         End If
+        If My.Settings.url_update_manifest <> "" Then APP_UPDATE_MANIFEST = My.Settings.url_update_manifest
 
         Dim regKey As RegistryKey
         ' Run this exe's WebBrowser controls in IE11 mode (11000). The key is set on each start,
@@ -87,6 +88,7 @@ Public Class frmLicenza2
         End If
 
         AddHandler Application.ThreadException, AddressOf MyThreadExceptionHandler
+        AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MyUnhandledExceptionHandler
 
         checkForUpdates()
 

@@ -50,7 +50,7 @@ Module modMain
                 reader.Close()
                 response.Close()
                 Dim tot As String
-                tot = responseFromServer.Replace(vbCrLf, vbCr).Replace(vbCr, vbCrLf).Replace(vbLf, vbCrLf)
+                tot = responseFromServer.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Replace(vbLf, vbCrLf)
 
                 Dim riga() As String = tot.Split(Chr(13))
                 Dim curr() As String = Application.ProductVersion.Split(".")
@@ -159,7 +159,7 @@ Module modMain
         End Try
         Try
             Dim dataReceived As String = client.DownloadString(My.Settings.url_web_service_activation & "?prodottoDemo=" & Application.ProductName & "&codice=" & codice_Demo & "&machineID=" & machineID & "&cliente=" & ragione_sociale & "&email=" & email)
-            If dataReceived = "OK" OrElse dataReceived.Length >= 10 Then
+            If dataReceived = "OK" OrElse (dataReceived.Length >= 10 AndAlso Not dataReceived.StartsWith("FAIL_")) Then
                 If dataReceived.Length = 10 Then
                     Dim spd As String() = dataReceived.Split("-")
                     statoLicenza = "Licenza DEMO attiva sino al " & spd(2) & "/" & spd(1) & "/" & spd(0)
@@ -242,7 +242,7 @@ Module modMain
         Try
             stato = 0
             Threading.Thread.Sleep(200)
-            w = WebRequest.Create("https://fatturazioneelettronica.aruba.it/#login")
+            w = WebRequest.Create(My.Settings.url_aruba & "#login")
 
             w.CookieContainer = cookies
             w.UserAgent = "Mozilla/5.0 (Windows NT 6.1; Win64; x64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/72.0.3626.119 Safari/537.36"
@@ -250,10 +250,11 @@ Module modMain
             Dim vv As Stream = resp.GetResponseStream()
             Dim sr As StreamReader = New StreamReader(vv)
             html = sr.ReadToEnd()
+            resp.Close()
             Console.WriteLine(html)
 
 
-            w = WebRequest.Create("https://fatturazioneelettronica.aruba.it/services/CredentialSession")
+            w = WebRequest.Create(My.Settings.url_aruba & "services/CredentialSession")
             w.CookieContainer = cookies
             w.Method = "POST"
 
@@ -272,6 +273,7 @@ Module modMain
             vv = resp.GetResponseStream()
             sr = New StreamReader(vv)
             html = sr.ReadToEnd()
+            resp.Close()
             Console.WriteLine(html)
 
 
@@ -303,7 +305,7 @@ Module modMain
 
         Dim cookies As New CookieContainer
 
-        Dim request As HttpWebRequest = WebRequest.Create("https://fatturazioneelettronica.aruba.it/#login")
+        Dim request As HttpWebRequest = WebRequest.Create(My.Settings.url_aruba & "#login")
         Dim response As WebResponse
 
         If sessiontoken = "" Then
@@ -316,7 +318,7 @@ Module modMain
 
         Dim reqString As Byte()
 
-        request = WebRequest.Create("https://fatturazioneelettronica.aruba.it/services/FatturaFrontEnd/CheckInvoiceForUpload")
+        request = WebRequest.Create(My.Settings.url_aruba & "services/FatturaFrontEnd/CheckInvoiceForUpload")
         request.CookieContainer = cookies
         request.Referer = "https://fatturazioneelettronica.aruba.it/"
         request.Accept = "application/json, text/plain, */*"
@@ -344,6 +346,7 @@ Module modMain
         response = request.GetResponse()
 
         Dim html As String = New StreamReader(response.GetResponseStream()).ReadToEnd()
+        response.Close()
 
         Console.WriteLine(html)
 
@@ -357,7 +360,7 @@ Module modMain
 
         '==========================================================================
 
-        request = WebRequest.Create("https://fatturazioneelettronica.aruba.it/services/FatturaFrontEnd/SignAndSendInvoiceAndLotWithoutUpload")
+        request = WebRequest.Create(My.Settings.url_aruba & "services/FatturaFrontEnd/SignAndSendInvoiceAndLotWithoutUpload")
         request.CookieContainer = cookies
         request.Referer = "https://fatturazioneelettronica.aruba.it/"
         request.Accept = "application/json, text/plain, */*"
@@ -392,6 +395,7 @@ Module modMain
         response = request.GetResponse()
 
         html = New StreamReader(response.GetResponseStream()).ReadToEnd()
+        response.Close()
 
         Console.WriteLine(html)
 
