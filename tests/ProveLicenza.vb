@@ -24,13 +24,15 @@ Public Class ProveLicenza
     End Sub
 
     <Fact>
-    Public Sub CodiceEDemoSonoRifiutati()
+    Public Sub InvioConCodiceEDemoSonoRifiutati()
         Using stub As New Sostituto(), f As frmLicenza2 = Finestra(), chiusore As New Chiusore(f)
             f.txtRagioneSociale.Text = "Rossi Srl"
             f.txtEmail.Text = "rossi@example.com"
+            Dim invio = Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.txtCodiceLicenza, {New KeyEventArgs(Keys.Enter)})
             f.txtCodiceLicenza.Text = "ABC"
-            f.btnOK.PerformClick()
-            f.Button1.PerformClick()
+            invio()
+            f.txtCodiceLicenza.Text = ""
+            invio()
 
             Assert.Equal(1, stub.Richieste("?prodotto=FatturInvia"))
             Assert.Equal(1, stub.Richieste("?prodottoDemo=FatturInvia"))
