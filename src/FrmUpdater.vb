@@ -33,6 +33,7 @@ Public Class frmUpdater
             DownLoadFileInBackground(_updateFile)
         Else
             IO.File.Copy(_updateFile.Trim(), applicationPath & "\UPDATER.EXE", True)
+            DownloadCompletato(Me, New AsyncCompletedEventArgs(Nothing, False, Nothing))
         End If
 
     End Sub

@@ -66,12 +66,13 @@ Public Class frmLicenza2
         End If
 
         If regKey.GetSubKeyNames().Contains(Application.ProductName & ".exe") = False Then
-            regKey.CreateSubKey(Application.ProductName & ".exe")
-            regKey.CreateSubKey(Application.ProductName & ".vshost.exe")
+            regKey.CreateSubKey(Application.ProductName & ".exe").Close()
+            regKey.CreateSubKey(Application.ProductName & ".vshost.exe").Close()
         End If
 
         regKey.SetValue(Application.ProductName & ".vshost.exe", 11000, RegistryValueKind.DWord)
         regKey.SetValue(Application.ProductName & ".exe", 11000, RegistryValueKind.DWord)
+        regKey.Close()
 
         Net.ServicePointManager.Expect100Continue = True
         ' Force TLS 1.2 before any HTTPS request, including the update manifest download.

@@ -231,7 +231,7 @@ Module modMain
                         vbCrLf & "Evento del: " & Now.ToLongTimeString() & vbCrLf & err1 & vbCrLf & err2,
                         True)
         Catch ex As Exception
-            writeToLog(ex.ToString)
+            Console.WriteLine(ex.ToString)
         End Try
         Console.WriteLine(err1)
         Console.WriteLine(err2)
@@ -279,6 +279,7 @@ Module modMain
 
         Catch ex As Exception
             MessageBox.Show("Errore nell'accesso con le credenziali Entratel / Fisconline. Evitare di riprovare l'accesso in quanto potrebbe bloccarsi l'utenza e si richiederebbe lo sblocco con la password di primo accesso tramite Entratel", Application.ProductName)
+            Return ""
         End Try
 
         Dim inf = JsonConvert.DeserializeObject(Of JObject)(html)
@@ -310,6 +311,7 @@ Module modMain
 
         If sessiontoken = "" Then
             If autenticazioneaccettazione(request, cookies, sessiontoken) = "" Then
+                Return False
             End If
         End If
 
@@ -436,7 +438,11 @@ Module modMain
             End If
         Loop While Not aperto
 
-        xmlDoc.Load(fs)
+        Try
+            xmlDoc.Load(fs)
+        Finally
+            fs.Close()
+        End Try
 
         Dim xmlnode As XmlNodeList
         xmlnode = xmlDoc.GetElementsByTagName("IdTrasmittente")
@@ -458,7 +464,6 @@ Module modMain
         Next
 
         xmlDoc.Save(filePath & "_corr.xml")
-        fs.Close()
 
         File.Delete(filePath)
         File.Move(filePath & "_corr.xml", filePath)

@@ -11,16 +11,35 @@ Public Class ProveAggiornamento
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A newer version, with a local installer, ends the program in End: so the test runs itself once more in a
+    ''' process of its own, which starts the program and presses AGGIORNA; the installer, copied as UPDATER.EXE
+    ''' and started by the updater, writes its argument into a file.
+    ''' </summary>
     <Fact>
-    Public Sub LAggiornamentoLocaleVieneCopiato()
-        applicationPath = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(applicationPath)
-        Dim installatore As String = Path.Combine(applicationPath, "setup.exe")
-        File.WriteAllText(installatore, "installatore")
-        Using f As New frmUpdater(installatore, "1.0.0.1", "1.0.0.0")
-            f.Show()
-            f.btnAggiorna.PerformClick()
+    Public Sub UnaVersionePiuRecenteAvviaLInstallatoreLocale()
+        Dim manifesto As String = Environment.GetEnvironmentVariable("MANIFESTO_AGGIORNAMENTO")
+        If manifesto IsNot Nothing Then
+            FatturInvia.My.Settings.url_update_manifest = manifesto
+            Dim timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub() Application.OpenForms.OfType(Of frmUpdater)().FirstOrDefault()?.btnAggiorna.PerformClick()
+            timer.Start()
+            modMain.main()
+            Return
+        End If
+        Using stub As New Sostituto()
+            Dim segno As String = Path.Combine(stub.Cartella, "avviato")
+            Dim installatore As String = Path.Combine(stub.Cartella, "setup.sh")
+            File.WriteAllText(installatore, "#!/bin/sh" & vbLf & "echo $1 > " & segno & vbLf)
+            Process.Start("chmod", "+x " & installatore).WaitForExit()
+            File.WriteAllText(Path.Combine(stub.Cartella, "aggiornamenti", "update.ver"), String.Join(vbCrLf, "1", "0", "0", "1", installatore))
+            Dim info As New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" -method {2}.{3}", Environment.GetCommandLineArgs()(0),
+                Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Tests.dll"), GetType(ProveAggiornamento).FullName, NameOf(UnaVersionePiuRecenteAvviaLInstallatoreLocale))) With {.UseShellExecute = False}
+            info.EnvironmentVariables("MANIFESTO_AGGIORNAMENTO") = FatturInvia.My.Settings.url_update_manifest
+            Using figlio As Process = Process.Start(info)
+                If Not figlio.WaitForExit(60000) Then figlio.Kill()
+            End Using
+            Assert.Equal("/SILENT", File.ReadAllText(segno).Trim())
         End Using
-        Assert.Equal("installatore", File.ReadAllText(Path.Combine(applicationPath, "UPDATER.EXE")))
     End Sub
 End Class

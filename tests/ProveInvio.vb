@@ -78,9 +78,28 @@ Public Class ProveInvio
                 f.btnInvia.PerformClick()
 
                 Assert.Single(chiusore.Chiuse)
-                Assert.NotEqual("Inviata", f.lvFatture.Items(0).SubItems(1).Text)
+                Assert.Equal("", f.lvFatture.Items(0).SubItems(1).Text)
                 Assert.False(Directory.Exists(Path.Combine(stub.Cartella, "inviate")))
             End Using
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnaFatturaMalformataMostraLErroreAncheSeIlLogNonSiScrive()
+        documentsFolder = Environment.SpecialFolder.MyDocuments
+        Dim log As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "FatturInvia", String.Format("ERR_{0}_{1}_{2}.log", Now.Year, Now.Month, Now.Day))
+        File.Delete(log)
+        Directory.CreateDirectory(log)
+        Try
+            sessiontoken = "sessione" ' already logged in, so the send reads the file at once
+            Dim fattura As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+            File.WriteAllText(fattura, "<FatturaElettronica>")
+            Using f As frmMain = Finestra({fattura, ""})
+                f.btnInvia.PerformClick()
+                Assert.NotEqual("", f.lvFatture.Items(0).SubItems(1).Text)
+            End Using
+        Finally
+            Directory.Delete(log)
+        End Try
     End Sub
 End Class
