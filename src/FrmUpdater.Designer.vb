@@ -29,7 +29,7 @@ Partial Class frmUpdater
         Me.lblStatus = New System.Windows.Forms.Label()
         Me.lblProg = New System.Windows.Forms.Label()
         Me.pbar = New System.Windows.Forms.ProgressBar()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnEsci = New System.Windows.Forms.Button()
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -93,21 +93,21 @@ Partial Class frmUpdater
         Me.pbar.TabIndex = 9
         Me.pbar.Visible = False
         '
-        'Button1
+        'btnEsci
         '
-        Me.Button1.Location = New System.Drawing.Point(321, 154)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 24)
-        Me.Button1.TabIndex = 12
-        Me.Button1.Text = "Esci"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnEsci.Location = New System.Drawing.Point(321, 154)
+        Me.btnEsci.Name = "btnEsci"
+        Me.btnEsci.Size = New System.Drawing.Size(75, 24)
+        Me.btnEsci.TabIndex = 12
+        Me.btnEsci.Text = "Esci"
+        Me.btnEsci.UseVisualStyleBackColor = True
         '
         'frmUpdater
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(408, 190)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnEsci)
         Me.Controls.Add(Me.lblStatus)
         Me.Controls.Add(Me.lblProg)
         Me.Controls.Add(Me.pbar)
@@ -131,5 +131,5 @@ Partial Class frmUpdater
     Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents lblProg As System.Windows.Forms.Label
     Friend WithEvents pbar As System.Windows.Forms.ProgressBar
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnEsci As System.Windows.Forms.Button
 End Class
