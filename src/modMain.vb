@@ -247,8 +247,8 @@ Module modMain
             w.CookieContainer = cookies
             w.UserAgent = "Mozilla/5.0 (Windows NT 6.1; Win64; x64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/72.0.3626.119 Safari/537.36"
             Dim resp As WebResponse = w.GetResponse()
-            Dim vv As Stream = resp.GetResponseStream()
-            Dim sr As StreamReader = New StreamReader(vv)
+            Dim dataStream As Stream = resp.GetResponseStream()
+            Dim sr As StreamReader = New StreamReader(dataStream)
             html = sr.ReadToEnd()
             resp.Close()
             Console.WriteLine(html)
@@ -270,8 +270,8 @@ Module modMain
                 stream.Write(postBuffer, 0, postBuffer.Length)
             End Using
             resp = w.GetResponse()
-            vv = resp.GetResponseStream()
-            sr = New StreamReader(vv)
+            dataStream = resp.GetResponseStream()
+            sr = New StreamReader(dataStream)
             html = sr.ReadToEnd()
             resp.Close()
             Console.WriteLine(html)
@@ -318,7 +318,7 @@ Module modMain
         setDatiTrasmittente(filepath)
 
 
-        Dim reqString As Byte()
+        Dim reqBytes As Byte()
 
         request = WebRequest.Create(My.Settings.url_aruba & "services/FatturaFrontEnd/CheckInvoiceForUpload")
         request.CookieContainer = cookies
@@ -326,9 +326,9 @@ Module modMain
         request.Accept = "application/json, text/plain, */*"
         request.ContentType = "application/json"
 
-        reqString = File.ReadAllBytes(filepath)
-        Dim d As String = "{""FileBase64"":""" + Convert.ToBase64String(reqString) + """, ""FileName"": """ + filepath.Substring(filepath.LastIndexOf("\") + 1) + """, ""TracciatoSdiAbilitato"": ""V_1_2_1""}"
-        reqString = System.Text.Encoding.ASCII.GetBytes(d)
+        reqBytes = File.ReadAllBytes(filepath)
+        Dim postString As String = "{""FileBase64"":""" + Convert.ToBase64String(reqBytes) + """, ""FileName"": """ + filepath.Substring(filepath.LastIndexOf("\") + 1) + """, ""TracciatoSdiAbilitato"": ""V_1_2_1""}"
+        reqBytes = System.Text.Encoding.ASCII.GetBytes(postString)
         request.UserAgent = "Mozilla/5.0 (Windows NT 6.1; Win64; x64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/72.0.3626.119 Safari/537.36"
         request.Headers.Add("entered-username", My.Settings.username_aruba)
         request.Headers.Add("auth-token", sessiontoken)
@@ -342,7 +342,7 @@ Module modMain
         request.Method = "POST"
 
         Using stream As Stream = request.GetRequestStream()
-            stream.Write(reqString, 0, reqString.Length)
+            stream.Write(reqBytes, 0, reqBytes.Length)
         End Using
 
         response = request.GetResponse()
@@ -368,10 +368,10 @@ Module modMain
         request.Accept = "application/json, text/plain, */*"
         request.ContentType = "application/json"
 
-        reqString = File.ReadAllBytes(filepath)
+        reqBytes = File.ReadAllBytes(filepath)
 
-        d = "{""FileBase64"":""" + Convert.ToBase64String(reqString) + """, ""OriginalFileName"": """ + filepath.Substring(filepath.LastIndexOf("\") + 1) + """, ""CreaAnagrafica"": true, ""CorreggiDatiTrasmittente"": false,  ""CorreggiSoggettoTrasmittente"": false, ""TracciatoSdiAbilitato"": ""V_1_2_1""}"
-        reqString = System.Text.Encoding.ASCII.GetBytes(d)
+        postString = "{""FileBase64"":""" + Convert.ToBase64String(reqBytes) + """, ""OriginalFileName"": """ + filepath.Substring(filepath.LastIndexOf("\") + 1) + """, ""CreaAnagrafica"": true, ""CorreggiDatiTrasmittente"": false,  ""CorreggiSoggettoTrasmittente"": false, ""TracciatoSdiAbilitato"": ""V_1_2_1""}"
+        reqBytes = System.Text.Encoding.ASCII.GetBytes(postString)
         request.UserAgent = "Mozilla/5.0 (Windows NT 6.1; Win64; x64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/72.0.3626.119 Safari/537.36"
 
         request.Headers.Add("entered-username", My.Settings.username_aruba)
@@ -391,7 +391,7 @@ Module modMain
         request.Method = "POST"
 
         Using stream As Stream = request.GetRequestStream()
-            stream.Write(reqString, 0, reqString.Length)
+            stream.Write(reqBytes, 0, reqBytes.Length)
         End Using
 
         response = request.GetResponse()
