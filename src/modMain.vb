@@ -52,7 +52,7 @@ Module modMain
                 Dim tot As String
                 tot = responseFromServer.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Replace(vbLf, vbCrLf)
 
-                Dim riga() As String = tot.Split(Chr(13))
+                Dim riga() As String = tot.Split(vbCr)
                 Dim curr() As String = Application.ProductVersion.Split(".")
 
                 If riga.Length = 5 Then
