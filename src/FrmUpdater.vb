@@ -79,7 +79,7 @@ Public Class frmUpdater
         Me.Icon = frmMain.Icon
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnEsci.Click
+    Private Sub btnEsci_Click(sender As Object, e As EventArgs) Handles btnEsci.Click
         Application.Exit()
     End Sub
 End Class
